@@ -7,12 +7,13 @@ Public Class InstallerTests
 
     Private ReadOnly root As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
     Private ReadOnly appdata As String = Path.Combine(root, "config")
+    Private ReadOnly work As String = Path.Combine(root, "work")
     Private ReadOnly form As Form1
 
     Public Sub New()
-        Directory.CreateDirectory(Path.Combine(root, "work"))
+        Directory.CreateDirectory(work)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", appdata)
-        Environment.CurrentDirectory = Path.Combine(root, "work")
+        Environment.CurrentDirectory = work
         form = New Form1()
         form.Show()
     End Sub
@@ -50,7 +51,7 @@ Public Class InstallerTests
         Assert.True(Directory.Exists(Minecraft("texturepacks")))
         Assert.Equal("Drag and Drop Here", Status())
         Dim package As String = GetType(ZipFile).Assembly.Location
-        Assert.Equal(File.ReadAllBytes(package), File.ReadAllBytes(Path.Combine(root, "work", "ICSharpCode.SharpZipLib.dll")))
+        Assert.Equal(File.ReadAllBytes(package), File.ReadAllBytes(Path.Combine(work, "ICSharpCode.SharpZipLib.dll")))
     End Sub
 
     <Fact>
