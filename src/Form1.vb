@@ -31,6 +31,7 @@ Public Class Form1
         If Path.GetExtension(filestest(0)) = ".zip" Then
             Dim Path As String = filestest(0)
 
+            Try
             ExtractArchive(Path, testPath)
             For Each map In My.Computer.FileSystem.GetFiles _
                         (testPath, FileIO.SearchOption.SearchAllSubDirectories, "*.dat")
@@ -80,8 +81,12 @@ Public Class Form1
                 Label1.Text = "Texture Installed"
                 time.Enabled = True
             End If
-            ' The scratch folder is removed after either branch, and also when neither matched.
-            My.Computer.FileSystem.DeleteDirectory(testPath, FileIO.DeleteDirectoryOption.DeleteAllContents)
+            Catch ex As Exception
+                MsgBox(ex.Message)
+            Finally
+                ' The scratch folder is removed after either branch, also when neither matched or a step failed.
+                If My.Computer.FileSystem.DirectoryExists(testPath) Then My.Computer.FileSystem.DeleteDirectory(testPath, FileIO.DeleteDirectoryOption.DeleteAllContents)
+            End Try
         Else
             MsgBox("Please use zip files only.")
         End If

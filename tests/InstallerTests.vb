@@ -41,9 +41,25 @@ Public Class InstallerTests
                 zip.Write(data, 0, data.Length)
             Next
         End Using
-        Dim files As New DataObject(DataFormats.FileDrop, New String() {zipPath})
-        form.Form1_DragDrop(form, New DragEventArgs(files, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        DropFile(zipPath)
         Return zipPath
+    End Function
+
+    ' Drops a file on the form, closes any message box it brings up, and returns how many there were.
+    Private Function DropFile(filePath As String) As Integer
+        Dim boxes As Integer = 0
+        Dim closer As New Timer With {.Interval = 100}
+        AddHandler closer.Tick, Sub()
+                                    For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot form).ToList()
+                                        boxes += 1
+                                        box.Close()
+                                    Next
+                                End Sub
+        closer.Start()
+        Dim files As New DataObject(DataFormats.FileDrop, New String() {filePath})
+        form.Form1_DragDrop(form, New DragEventArgs(files, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        closer.Dispose()
+        Return boxes
     End Function
 
     <Fact>
@@ -100,6 +116,15 @@ Public Class InstallerTests
         Assert.Empty(Directory.GetFiles(Minecraft("texturepacks")))
         Assert.False(Directory.Exists(Path.Combine(appdata, "test")))
         Assert.Equal("Drag and Drop Here", Status())
+    End Sub
+
+    <Fact>
+    Public Sub BrokenZipShowsAMessageAndLeavesNoScratchFolder()
+        Dim broken As String = Path.Combine(root, "broken.zip")
+        File.WriteAllText(broken, "not a zip")
+        Assert.Equal(1, DropFile(broken))
+        Assert.Equal("Drag and Drop Here", Status())
+        Assert.False(Directory.Exists(Path.Combine(appdata, "test")))
     End Sub
 
     <Fact>
