@@ -67,8 +67,13 @@ Public Class Form1
                     Dim level As New FileInfo(map)
 
                     ' CopyDirectory copies the contents of the source, so taking the parent keeps
-                    ' the world folder's own name: test\World\level.dat ends up as saves\World.
-                    My.Computer.FileSystem.CopyDirectory(level.Directory.Parent.FullName, mapsPath, True)
+                    ' the world folder's own name: test\World\level.dat ends up as saves\World. A world
+                    ' whose files sit at the root of the zip has no folder, so it takes the zip's name.
+                    If level.Directory.Parent.FullName = appdata Then
+                        My.Computer.FileSystem.CopyDirectory(level.DirectoryName, mapsPath + System.IO.Path.GetFileNameWithoutExtension(Path), True)
+                    Else
+                        My.Computer.FileSystem.CopyDirectory(level.Directory.Parent.FullName, mapsPath, True)
+                    End If
                 Next
 
                 Label1.Text = "Map Installed"

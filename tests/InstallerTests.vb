@@ -82,6 +82,14 @@ Public Class InstallerTests
     End Sub
 
     <Fact>
+    Public Sub MapZipWithItsFilesAtTheRootTakesTheZipsName()
+        Drop("Island.zip", "level.dat", "region/r.0.0.mca")
+        Assert.True(File.Exists(Minecraft("saves", "Island", "level.dat")))
+        Assert.True(File.Exists(Minecraft("saves", "Island", "region", "r.0.0.mca")))
+        Assert.Equal("Map Installed", Status())
+    End Sub
+
+    <Fact>
     Public Sub TextureZipIsCopiedIntoTexturePacks()
         Dim zipPath As String = Drop("pack.zip", "terrain.png", "pack.png", "pack.txt")
         Assert.Equal(File.ReadAllBytes(zipPath), File.ReadAllBytes(Minecraft("texturepacks", "pack.zip")))
