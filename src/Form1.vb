@@ -27,8 +27,8 @@ Public Class Form1
         Dim inpack As String = 0
         Dim inmap As String = 0
         Dim filestest As String() = e.Data.GetData(DataFormats.FileDrop)
-        ' Only the first dropped file is used, and the extension test is case-sensitive.
-        If Path.GetExtension(filestest(0)) = ".zip" Then
+        ' Only the first dropped file is used.
+        If Path.GetExtension(filestest(0)).ToLower() = ".zip" Then
             Dim Path As String = filestest(0)
 
             Try
@@ -57,9 +57,9 @@ Public Class Form1
                     My.Computer.FileSystem.DeleteFile(DS_)
                 Next
 
-                For Each MAC In My.Computer.FileSystem.GetFiles _
+                For Each MAC In My.Computer.FileSystem.GetDirectories _
                             (testPath, FileIO.SearchOption.SearchAllSubDirectories, "*__MACOSX")
-                    My.Computer.FileSystem.DeleteFile(MAC)
+                    My.Computer.FileSystem.DeleteDirectory(MAC, FileIO.DeleteDirectoryOption.DeleteAllContents)
                 Next
 
                 For Each map In My.Computer.FileSystem.GetFiles _
