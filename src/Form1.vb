@@ -24,8 +24,8 @@ Public Class Form1
 
     Public Sub Form1_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles MyBase.DragDrop
         ' Both start at "0"; the scans below only ever raise them.
-        Dim inpack As String = 0
         Dim inmap As String = 0
+        Dim inpack As String = 0
         Dim filestest As String() = e.Data.GetData(DataFormats.FileDrop)
         ' Only the first dropped file is used.
         If Path.GetExtension(filestest(0)).ToLower() = ".zip" Then
@@ -35,18 +35,18 @@ Public Class Form1
             ExtractArchive(Path, testPath)
             For Each map In My.Computer.FileSystem.GetFiles _
                         (testPath, FileIO.SearchOption.SearchAllSubDirectories, "*.dat")
-                inpack = 2
+                inmap = 2
             Next
 
             For Each texture In My.Computer.FileSystem.GetFiles _
                         (testPath, FileIO.SearchOption.SearchAllSubDirectories, "*.png")
-                inmap = 1
+                inpack = 1
             Next
 
             ' Both flags are strings, so they are compared as text; single digits sort like
             ' numbers. If both kinds of file are found, "2" > "1" and a map wins. If neither is
             ' found, "0" = "0" and nothing is installed.
-            If inpack > inmap Then
+            If inmap > inpack Then
                 For Each txt In My.Computer.FileSystem.GetFiles _
                             (testPath, FileIO.SearchOption.SearchAllSubDirectories, "*.txt")
                     My.Computer.FileSystem.DeleteFile(txt)
@@ -80,7 +80,7 @@ Public Class Form1
                 ' The timer puts the prompt back after 4500 ms.
                 time.Enabled = True
 
-            ElseIf inmap > inpack Then
+            ElseIf inpack > inmap Then
                 ' The dropped zip itself is copied, not the extracted files.
                 My.Computer.FileSystem.CopyFile(filestest(0), textPath + My.Computer.FileSystem.GetName(filestest(0)), True)
                 Label1.Text = "Texture Installed"
