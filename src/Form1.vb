@@ -29,10 +29,10 @@ Public Class Form1
         Dim filestest As String() = e.Data.GetData(DataFormats.FileDrop)
         ' Only the first dropped file is used.
         If Path.GetExtension(filestest(0)).ToLower() = ".zip" Then
-            Dim Path As String = filestest(0)
+            Dim zipPath As String = filestest(0)
 
             Try
-            ExtractArchive(Path, testPath)
+            ExtractArchive(zipPath, testPath)
             For Each map In My.Computer.FileSystem.GetFiles _
                         (testPath, FileIO.SearchOption.SearchAllSubDirectories, "*.dat")
                 inmap = 2
@@ -70,7 +70,7 @@ Public Class Form1
                     ' the world folder's own name: test\World\level.dat ends up as saves\World. A world
                     ' whose files sit at the root of the zip has no folder, so it takes the zip's name.
                     If level.Directory.Parent.FullName = appdata Then
-                        My.Computer.FileSystem.CopyDirectory(level.DirectoryName, mapsPath + System.IO.Path.GetFileNameWithoutExtension(Path), True)
+                        My.Computer.FileSystem.CopyDirectory(level.DirectoryName, mapsPath + Path.GetFileNameWithoutExtension(zipPath), True)
                     Else
                         My.Computer.FileSystem.CopyDirectory(level.Directory.Parent.FullName, mapsPath, True)
                     End If
